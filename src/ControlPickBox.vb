@@ -1,0 +1,3 @@
+Public Class ControlPickBox
+
+End Class
