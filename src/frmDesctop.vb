@@ -349,11 +349,11 @@ On Error GoTo Err_
         Dim fileName As String = RandFileName()
 
         Dim strScreen_Out As String
-        strScreen_Out = My.Application.Info.DirectoryPath & "\screens\" & fileName & ".jpg"
+        strScreen_Out = Combine(My.Application.Info.DirectoryPath, "screens", fileName & ".jpg")
         SaveScreen(strScreen_Out)
 
         Dim strScreen_tb_Out As String
-        strScreen_tb_Out = My.Application.Info.DirectoryPath & "\screens\_" & fileName & ".jpg"
+        strScreen_tb_Out = Combine(My.Application.Info.DirectoryPath, "screens", "_" & fileName & ".jpg")
         MakeTumbnail(strScreen_tb_Out)
 
         frmUpload.ProgressBar1.Value = 10
