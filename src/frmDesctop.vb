@@ -564,7 +564,7 @@ Err_file:
             Loop
             Dim client As New System.Net.WebClient()
 
-            client.DownloadFileAsync(New Uri("http:\\www.picture-host.example/update/scnupdate.exe"), My.Application.Info.DirectoryPath + "\scnupdate.exe")
+            client.DownloadFileAsync(New Uri("http://www.picture-host.example/update/scnupdate.exe"), My.Application.Info.DirectoryPath + "\scnupdate.exe")
 
             AddHandler client.DownloadFileCompleted, AddressOf myWebClient_DownloadCompleted
         End If
