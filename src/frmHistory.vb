@@ -52,6 +52,7 @@ Public Class frmHistory
     End Sub
 
     Private Sub btnOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOpen.Click
+        openLink()
     End Sub
 
     Private Sub openLink()
