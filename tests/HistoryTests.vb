@@ -38,6 +38,9 @@ Public Class HistoryTests
         IO.File.WriteAllText(browser, "#!/bin/sh" & vbLf & "echo ""$1"" >> '" & log & "'" & vbLf)
         Process.Start("chmod", "+x """ & browser & """").WaitForExit()
         Environment.SetEnvironmentVariable("BROWSER", browser)
+        ' No desktop's browser: xdg-open then hands the address to $BROWSER.
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", host.Data)
+        Environment.SetEnvironmentVariable("XDG_DATA_DIRS", host.Data)
         Dim history = Open()
         history.ListView1.Items("_bbb.jpg").Selected = True
         history.btnOpen.PerformClick()
