@@ -24,7 +24,7 @@ Public Class UploadTests
         Dim popup = Send()
         Dim name = IO.Path.GetFileNameWithoutExtension(host.Photos().Single(Function(f) Not f.StartsWith("tb_")))
         Assert.Matches("^[a-z]{20}$", name)
-        Assert.Equal({name & ".jpg", "tb_" & name & ".jpg"}, host.Photos())
+        Assert.Equal({name & ".jpg", "tb_" & name & ".jpg"}.OrderBy(Function(f) f), host.Photos())
         Using thumbnail = Image.FromFile(IO.Path.Combine(host.Data, "gallery", "photos", "tb_" & name & ".jpg"))
             Assert.Equal(New Size(230, 180), thumbnail.Size)
         End Using
