@@ -3,11 +3,9 @@ Public Class HistoryTests
 
     Private ReadOnly host As PictureHost
     Private ReadOnly screens As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "screens")
-    Private ReadOnly photos As String
 
     Public Sub New(ByVal host As PictureHost)
         Me.host = host
-        photos = IO.Path.Combine(host.Data, "gallery", "photos")
         If IO.Directory.Exists(screens) Then IO.Directory.Delete(screens, True)
         IO.Directory.CreateDirectory(screens)
         For Each name In {"_aaa.jpg", "aaa.jpg", "_bbb.jpg", "bbb.jpg", "_ccc.png", "_ddd.JPG", "x_eee.jpg"}
@@ -52,8 +50,8 @@ Public Class HistoryTests
     <Fact>
     Public Sub DeleteRemovesPictureFromHostAndLocalFiles()
         IO.File.WriteAllLines(IO.Path.Combine(host.Data, "registry", "aaa"), {"1", "shot"})
-        IO.File.Copy(IO.Path.Combine(screens, "aaa.jpg"), IO.Path.Combine(photos, "aaa.jpg"), True)
-        IO.File.Copy(IO.Path.Combine(screens, "_aaa.jpg"), IO.Path.Combine(photos, "tb_aaa.jpg"), True)
+        IO.File.Copy(IO.Path.Combine(screens, "aaa.jpg"), IO.Path.Combine(host.PhotosFolder, "aaa.jpg"), True)
+        IO.File.Copy(IO.Path.Combine(screens, "_aaa.jpg"), IO.Path.Combine(host.PhotosFolder, "tb_aaa.jpg"), True)
         Dim history = Open()
         history.ListView1.Items("_aaa.jpg").Selected = True
         history.btnDelete.PerformClick()

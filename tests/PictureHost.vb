@@ -5,6 +5,7 @@ Public Class PictureHost
     Implements IDisposable
 
     Public ReadOnly Data As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())).FullName
+    Public ReadOnly PhotosFolder As String = IO.Path.Combine(Data, "gallery", "photos")
     Private server As Process
 
     Public Sub New()
@@ -34,7 +35,7 @@ Public Class PictureHost
     End Function
 
     Public Function Photos() As String()
-        Return IO.Directory.GetFiles(IO.Path.Combine(Data, "gallery", "photos")).Select(Function(f) IO.Path.GetFileName(f)).OrderBy(Function(f) f).ToArray()
+        Return IO.Directory.GetFiles(PhotosFolder).Select(Function(f) IO.Path.GetFileName(f)).OrderBy(Function(f) f).ToArray()
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -25,7 +25,7 @@ Public Class UploadTests
         Dim name = IO.Path.GetFileNameWithoutExtension(host.Photos().Single(Function(f) Not f.StartsWith("tb_")))
         Assert.Matches("^[a-z]{20}$", name)
         Assert.Equal({name & ".jpg", "tb_" & name & ".jpg"}.OrderBy(Function(f) f), host.Photos())
-        Using thumbnail = Image.FromFile(IO.Path.Combine(host.Data, "gallery", "photos", "tb_" & name & ".jpg"))
+        Using thumbnail = Image.FromFile(IO.Path.Combine(host.PhotosFolder, "tb_" & name & ".jpg"))
             Assert.Equal(New Size(230, 180), thumbnail.Size)
         End Using
         Assert.Equal({"1", "My shot"}, IO.File.ReadAllLines(IO.Path.Combine(host.Data, "registry", name)))
@@ -58,7 +58,7 @@ Public Class UploadTests
         Dim removing = True
         Dim remover As New Threading.Thread(Sub()
                                                 Do While removing
-                                                    For Each f In IO.Directory.GetFiles(IO.Path.Combine(host.Data, "gallery", "photos"))
+                                                    For Each f In IO.Directory.GetFiles(host.PhotosFolder)
                                                         IO.File.Delete(f)
                                                     Next
                                                 Loop
