@@ -16,9 +16,21 @@ Public Class HistoryTests
     End Sub
 
     Private Function Open() As frmHistory
+        My.MyProject.Forms.frmHistory = Nothing
         StartDesctop().ToolStripMenuItem2.PerformClick()
         Return My.MyProject.Forms.frmHistory
     End Function
+
+    <Fact>
+    Public Sub OpensEmptyOnFreshBuildFolder()
+        IO.Directory.Delete(screens, True)
+        ' Lays out the folders that a build of the program puts beside it, here.
+        Dim app = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "src", "App.vbproj")
+        Process.Start("dotnet", "msbuild -nologo -v:q -t:MakeScreensFolder -p:OutDir=""" & AppDomain.CurrentDomain.BaseDirectory & """ """ & app & """").WaitForExit()
+        Dim history = Open()
+        Assert.True(history.Visible)
+        Assert.Empty(history.ListView1.Items)
+    End Sub
 
     <Fact>
     Public Sub ListsThumbnailsAndSelectionEnablesButtons()
