@@ -348,6 +348,7 @@ Partial Class frmDesctop
         Me.Controls.Add(Me.PictureBox1)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.KeyPreview = True
         Me.Name = "frmDesctop"
         Me.ShowInTaskbar = False
         Me.Text = "TorriLor"

@@ -39,6 +39,16 @@ Public Class frmDesctop
 
     Private Sub frmDesctop_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         UnregisterHotKey(Me.Handle, 9)
+        NotifyIcon2.Dispose()
+    End Sub
+
+    Private Sub frmDesctop_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+        ' Before the first capture the form belongs in the tray: Mono's Application.Run activates it and
+        ' the window manager restores it. Maximized is asked for while the window manager still holds it.
+        If PictureBox1.Image Is Nothing Then
+            WindowState = FormWindowState.Maximized
+            Me.Hide()
+        End If
     End Sub
 
     Private Sub frmDesctop_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown

@@ -5,6 +5,7 @@ Public Class DesctopTests
     <Fact>
     Public Sub StartShowsTrayIconWithMenuAndRegistersPrint()
         Dim form = StartDesctop()
+        Assert.False(form.Visible)
         Assert.Equal("TorriLor", form.NotifyIcon2.Text)
         Assert.True(form.NotifyIcon2.Visible)
         Assert.Same(form.ContextMenuStrip1, form.NotifyIcon2.ContextMenuStrip)
@@ -118,12 +119,14 @@ Public Class DesctopTests
     Public Sub CloseAndEscapeHideTheForm()
         Dim form = Capture()
         Drag(form, 100, 100, 300, 250)
+        form.btnClose.Focus()
         form.btnClose.PerformClick()
         Assert.False(form.Visible)
         Assert.False(form.IsDisposed)
-        form.Close()
-        form = Capture()
-        Private_(form, "frmDesctop_KeyDown", form, New KeyEventArgs(Keys.Escape))
+        ' The clicked button keeps the focus into the next capture.
+        Capture(form)
+        Process.Start("xdotool", "windowfocus --sync " & form.Handle.ToString() & " key Escape").WaitForExit()
+        Pump(Function() Not form.Visible, 2)
         Assert.False(form.Visible)
         form.Close()
     End Sub
@@ -163,6 +166,8 @@ Public Class DesctopTests
         Dim form = StartDesctop()
         form.ToolStripMenuItem5.PerformClick()
         Assert.True(form.IsDisposed)
+        ' A tray icon left behind hangs Mono's exit in its finalizer.
+        Assert.False(CBool(Private_(form.NotifyIcon2, "systray_active")))
         Using other As New Form
             Assert.Equal(1, RegisterHotKey(other.Handle, 1, 0, 44))
             UnregisterHotKey(other.Handle, 1)
@@ -173,13 +178,16 @@ Public Class DesctopTests
     Public Sub SecondInstanceClosesItself()
         Dim program As New ProcessStartInfo(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TorriLor"), "TorriLor.exe") With {
             .UseShellExecute = False, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory}
+        Dim quietly As Boolean
         Using first = Process.Start(program)
             Threading.Thread.Sleep(5000)
             Using second = Process.Start(program)
                 Assert.True(second.WaitForExit(20000))
+                quietly = second.ExitCode = 0
             End Using
             Assert.False(first.HasExited)
             first.Kill()
         End Using
+        Assert.True(quietly)
     End Sub
 End Class

@@ -38,7 +38,8 @@ Public Module Helpers
         Loop
     End Sub
 
-    ''' <summary>Closes what an earlier test left open, then loads the main form hidden in the tray, as at start.</summary>
+    ''' <summary>Closes what an earlier test left open, then starts the main form as Application.Run does:
+    ''' shown, then activated. Under Xvfb no window manager activates it, so Activated is raised here.</summary>
     Public Function StartDesctop() As frmDesctop
         For Each f As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form))
             f.Close()
@@ -46,14 +47,16 @@ Public Module Helpers
         My.MyProject.Forms.frmDesctop = Nothing
         Dim form = My.MyProject.Forms.frmDesctop
         form.Timer3.Enabled = False
-        form.Show()
-        form.Hide()
+        form.Visible = True
+        form.Activate()
+        Private_(form, "OnActivated", EventArgs.Empty)
         Return form
     End Function
 
-    ''' <summary>Starts a capture from the tray over a white screen and waits for the frozen screenshot.</summary>
-    Public Function Capture() As frmDesctop
-        Dim form = StartDesctop()
+    ''' <summary>Starts a capture from the tray over a white screen (in a newly started form unless one is
+    ''' given) and waits for the frozen screenshot.</summary>
+    Public Function Capture(Optional ByVal form As frmDesctop = Nothing) As frmDesctop
+        If form Is Nothing Then form = StartDesctop()
         Using white As New Form With {.BackColor = Color.White, .FormBorderStyle = FormBorderStyle.None, .StartPosition = FormStartPosition.Manual, .Bounds = Screen}
             white.Show()
             Pump(Function() False, 1)
