@@ -183,16 +183,21 @@ Public Class frmDesctop
                             Dim gr2 As Graphics = PictureBox1.CreateGraphics
                             Dim BorderPen As Pen = New Pen(Color.FromArgb(100, Color.Red), 4)
                             gr2.DrawPath(BorderPen, mousePath)
+                            gr2.Dispose()
+                            BorderPen.Dispose()
 
                             gr2 = Graphics.FromImage(bmpScreenshot)
                             BorderPen = New Pen(Color.FromArgb(100, Color.Red), 4)
                             gr2.DrawPath(BorderPen, mousePath)
+                            gr2.Dispose()
+                            BorderPen.Dispose()
                         Catch
                         End Try
 
                         'Cropping...
                     Else
                         If e.Y > oCropY Then
+                            CropY = oCropY
                             cropHeight = CInt(e.Y - CropY)
                         Else
                             cropHeight = oCropY - e.Y
@@ -200,6 +205,7 @@ Public Class frmDesctop
                         End If
 
                         If e.X > oCropX Then
+                            CropX = oCropX
                             cropWidth = CInt(e.X - CropX)
                         Else
                             cropWidth = oCropX - e.X
@@ -210,6 +216,7 @@ Public Class frmDesctop
 
                         gr = PictureBox1.CreateGraphics()
                         gr.DrawRectangle(cropPen, CropX, CropY, cropWidth, cropHeight)
+                        gr.Dispose()
                         DrawOutCropArea(CInt(CropX), CInt(CropY), cropWidth, cropHeight)
                     End If
                 End If 'End if raster cropping
@@ -220,6 +227,7 @@ Public Class frmDesctop
                     gr = PictureBox1.CreateGraphics() 'PictureBox Graphic
                     gr.DrawLine(rectPen, e.X, 0, e.X, Screen.PrimaryScreen.Bounds.Height)
                     gr.DrawLine(rectPen, 0, e.Y, Screen.PrimaryScreen.Bounds.Width, e.Y)
+                    gr.Dispose()
                 End If
 
             End If
@@ -266,8 +274,16 @@ Public Class frmDesctop
         gr.FillRectangle(BorderBrush, rec2)
         gr.FillRectangle(BorderBrush, rec3)
         gr.DrawRectangle(rectPen, xPosition, yPosition, width, height)
+        Dim oldImage As Image = PictureBox1.Image, oldBackgroundImage As Image = PictureBox1.BackgroundImage
         PictureBox1.Image = CType(dupBitmap.Clone(), Bitmap)
         PictureBox1.BackgroundImage = CType(dupBitmap.Clone(), Bitmap)
+        ' The screenshot itself stays: the selection is cut from it.
+        If oldImage IsNot bmpScreenshot Then oldImage.Dispose()
+        If oldBackgroundImage IsNot Nothing Then oldBackgroundImage.Dispose()
+        dupBitmap.Dispose()
+        gr.Dispose()
+        BorderBrush.Dispose()
+        BorderPen.Dispose()
     End Sub
 
     Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer1.Tick
@@ -394,7 +410,7 @@ On Error GoTo Err_
         requestStream_tb.Dispose()
 
         bUrlCompleted = False
-        WebBrowser1.Navigate("http://www.picture-host.example/soft.php?fn=" & fileName & ".jpg" & "&ln=" & fileName & "&ig=" & IIf(chkShowAll.CheckState = CheckState.Checked, 1, 0) & "&cn=" & txtFileName.Text)
+        WebBrowser1.Navigate("http://www.picture-host.example/soft.php?fn=" & fileName & ".jpg" & "&ln=" & fileName & "&ig=" & IIf(chkShowAll.CheckState = CheckState.Checked, 1, 0) & "&cn=" & Uri.EscapeDataString(txtFileName.Text))
 
         frmUpload.ProgressBar1.Value = 80
         While bUrlCompleted = False
@@ -441,6 +457,7 @@ Err_file:
         Dim myEncoderParameters As New EncoderParameters(1)
         Dim myEncoderParameter As New EncoderParameter(myEncoder, 80)
         myEncoderParameters.Param(0) = myEncoderParameter
+        If LCase(GetExtension(strFileName)) = ".bmp" Then jgpEncoder = GetEncoder(Imaging.ImageFormat.Bmp)
 
         cropBitmap.Save(strFileName, jgpEncoder, myEncoderParameters)
 
@@ -543,6 +560,7 @@ Err_file:
     Private Sub Timer3_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer3.Tick
         Dim sVer As String
         Dim sSite As String
+        Dim vSite As Version = Nothing
         Dim proc As Process
 
         Timer3.Enabled = False
@@ -555,13 +573,14 @@ Err_file:
         Loop
 
         sSite = WebBrowser1.DocumentText
-        If sSite > sVer Then
+        If Version.TryParse(sSite, vSite) AndAlso vSite > New Version(sVer) Then
             Dim currentProcess As Process = Process.GetCurrentProcess()
             Dim processesupd As Process() = Process.GetProcessesByName("ScnUpdate")
 
             For Each proc In processesupd
                 If (proc.Id <> currentProcess.Id) Then
                     proc.Kill()
+                    proc.WaitForExit()
                 End If
             Next proc
 
@@ -570,6 +589,7 @@ Err_file:
                     System.IO.File.Delete(My.Application.Info.DirectoryPath + "\scnupdate.exe")
                 Catch
                     Application.DoEvents()
+                    Exit Do
                 End Try
             Loop
             Dim client As New System.Net.WebClient()
@@ -581,7 +601,9 @@ Err_file:
     End Sub
 
     Private Sub myWebClient_DownloadCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
-        System.Diagnostics.Process.Start(My.Application.Info.DirectoryPath + "\scnupdate.exe")
+        If e.Error Is Nothing And Not e.Cancelled Then
+            System.Diagnostics.Process.Start(My.Application.Info.DirectoryPath + "\scnupdate.exe")
+        End If
     End Sub
 
 

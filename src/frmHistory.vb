@@ -29,7 +29,7 @@ Public Class frmHistory
             ' Only names starting with "_" and ending in lower-case ".jpg" are listed, e.g.
             ' "_abc.jpg".
             If Mid(fi.FullName, Len(fi.FullName) - 3) = ".jpg" And Mid(fi.Name, 1, 1) = "_" Then
-                ImageList1.Images.Add(fi.Name, Image.FromFile(fi.FullName))
+                ImageList1.Images.Add(fi.Name, Image.FromStream(New MemoryStream(File.ReadAllBytes(fi.FullName))))
                 ListView1.Items.Add(fi.Name, "", fi.Name)
                 ListView1.Items.Item(fi.Name).Tag = fi.Name
             End If
@@ -113,11 +113,13 @@ Public Class frmHistory
             myFTP1.Method = WebRequestMethods.Ftp.DeleteFile
 
             myFTP1Response = DirectCast(myFTP1.GetResponse(), FtpWebResponse)
+            myFTP1Response.Close()
             '-- thumbmail
             myFTP2 = DirectCast(FtpWebRequest.Create("ftp://ftp.picture-gallery.example/gallery/photos/" & "tb_" & strLink & ".jpg"), FtpWebRequest)
             myFTP2.Credentials = New NetworkCredential("<ftp-user>", "<ftp-password>")
             myFTP2.Method = WebRequestMethods.Ftp.DeleteFile
             myFTP2Response = DirectCast(myFTP2.GetResponse(), FtpWebResponse)
+            myFTP2Response.Close()
 
 
             ' From here on, errors show their description and re-enable the button.

@@ -38,6 +38,21 @@ Public Class DesctopTests
         Assert.Equal(Color.White.ToArgb(), shown.GetPixel(200, 200).ToArgb())
         Assert.True(shown.GetPixel(50, 50).R < 200)
         Assert.Equal(New Point(300 - form.Panel1.Width, 250), form.Panel1.Location)
+        ' Each move replaces the shown picture; the one before is released.
+        Private_(form, "PictureBox1_MouseMove", form.PictureBox1, New MouseEventArgs(MouseButtons.Left, 0, 310, 260, 0))
+        Assert.Throws(Of ArgumentException)(Function() shown.Width)
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DragBackPastStartSelectsFromStart()
+        Dim form = Capture()
+        Private_(form, "PictureBox1_MouseDown", form.PictureBox1, New MouseEventArgs(MouseButtons.Left, 1, 200, 200, 0))
+        Private_(form, "PictureBox1_MouseMove", form.PictureBox1, New MouseEventArgs(MouseButtons.Left, 0, 100, 100, 0))
+        Private_(form, "PictureBox1_MouseMove", form.PictureBox1, New MouseEventArgs(MouseButtons.Left, 0, 300, 250, 0))
+        Private_(form, "PictureBox1_MouseUp", form.PictureBox1, New MouseEventArgs(MouseButtons.Left, 1, 300, 250, 0))
+        form.btnCopy.PerformClick()
+        Assert.Equal(New Size(100, 50), ClipboardImage().Size)
         form.Close()
     End Sub
 

@@ -111,13 +111,17 @@ Public Class UploadTests
         IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TorriLor.exe"), IO.Path.Combine(host.Data, "update", "scnupdate.exe"), True)
         IO.File.Delete(local)
 
-        IO.File.WriteAllText(IO.Path.Combine(host.Data, "update", "version.php"), "1.0.0.0")
-        Dim form = StartDesctop()
-        form.Timer3.Enabled = True
-        Pump(Function() Not form.Timer3.Enabled)
-        Pump(Function() IO.File.Exists(local), 2)
-        Assert.False(IO.File.Exists(local))
-        form.Close()
+        Dim form As frmDesctop
+        ' The same version, also as a file that ends in a line break.
+        For Each version In {"1.0.0.0", "1.0.0.0" & vbLf}
+            IO.File.WriteAllText(IO.Path.Combine(host.Data, "update", "version.php"), version)
+            form = StartDesctop()
+            form.Timer3.Enabled = True
+            Pump(Function() Not form.Timer3.Enabled)
+            Pump(Function() IO.File.Exists(local), 2)
+            Assert.False(IO.File.Exists(local))
+            form.Close()
+        Next
 
         IO.File.WriteAllText(IO.Path.Combine(host.Data, "update", "version.php"), "1.0.1.0")
         form = StartDesctop()
@@ -131,6 +135,39 @@ Public Class UploadTests
         started.Kill()
         Assert.Equal(IO.File.ReadAllBytes(IO.Path.Combine(host.Data, "update", "scnupdate.exe")), IO.File.ReadAllBytes(local))
         form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub UpdateGoesOnWhenOldUpdaterCannotBeDeleted()
+        Dim local = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "scnupdate.exe")
+        IO.Directory.CreateDirectory(IO.Path.Combine(host.Data, "update"))
+        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TorriLor.exe"), IO.Path.Combine(host.Data, "update", "scnupdate.exe"), True)
+        IO.File.WriteAllText(IO.Path.Combine(host.Data, "update", "version.php"), "1.0.1.0")
+        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TorriLor.exe"), local, True)
+        Process.Start("chattr", "+i " & local).WaitForExit()
+        Dim released = False
+        Dim release As New Threading.Thread(Sub()
+                                                Threading.Thread.Sleep(5000)
+                                                released = True
+                                                Process.Start("chattr", "-i " & local).WaitForExit()
+                                            End Sub)
+        release.Start()
+        Dim form = StartDesctop()
+        form.Timer3.Enabled = True
+        Pump(Function() Not form.Timer3.Enabled)
+        Dim spun = released
+        ' The download into the old file fails: neither file may be started.
+        Dim started As Process = Nothing
+        Pump(Function()
+                 started = Process.GetProcesses().FirstOrDefault(Function(p) CommandLine(p).Contains("scnupdate.exe"))
+                 Return started IsNot Nothing
+             End Function, 3)
+        If started IsNot Nothing Then started.Kill()
+        release.Join()
+        IO.File.Delete(local)
+        form.Close()
+        Assert.False(spun)
+        Assert.Null(started)
     End Sub
 
     Private Shared Function CommandLine(ByVal p As Process) As String
