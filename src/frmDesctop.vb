@@ -347,7 +347,11 @@ Public Class frmDesctop
         SaveFileDialog1.RestoreDirectory = True
 
         If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            SaveScreen(SaveFileDialog1.FileName)
+            Try
+                SaveScreen(SaveFileDialog1.FileName)
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, " Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Try
         End If
         Me.Hide()
     End Sub

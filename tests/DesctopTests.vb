@@ -131,6 +131,33 @@ Public Class DesctopTests
     End Sub
 
     <Fact>
+    Public Sub SaveIntoMissingFolderShowsError()
+        Dim form = Capture()
+        Drag(form, 100, 100, 300, 250)
+        form.txtFileName.Text = "/nonexistent/shot"
+        Dim shown As Form = Nothing
+        Dim answer As New Timer With {.Interval = 500}
+        AddHandler answer.Tick, Sub()
+                                    shown = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                                    If shown Is Nothing Then
+                                        Private_(form.SaveFileDialog1, "OnClickOpenSaveButton", Nothing, EventArgs.Empty)
+                                    Else
+                                        answer.Stop()
+                                        shown.Close()
+                                    End If
+                                End Sub
+        answer.Start()
+        Try
+            form.btnSave.PerformClick()
+        Finally
+            answer.Stop()
+        End Try
+        Assert.NotNull(shown)
+        Assert.False(form.Visible)
+        form.Close()
+    End Sub
+
+    <Fact>
     Public Sub CloseAndEscapeHideTheForm()
         Dim form = Capture()
         Drag(form, 100, 100, 300, 250)
