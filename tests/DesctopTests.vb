@@ -113,13 +113,7 @@ Public Class DesctopTests
         Drag(form, 100, 100, 300, 250)
         form.txtFileName.Text = "shot"
         form.SaveFileDialog1.InitialDirectory = folder
-        Dim accept As New Timer With {.Interval = 500}
-        AddHandler accept.Tick, Sub()
-                                    accept.Stop()
-                                    Private_(form.SaveFileDialog1, "OnClickOpenSaveButton", Nothing, EventArgs.Empty)
-                                End Sub
-        accept.Start()
-        form.btnSave.PerformClick()
+        Assert.Null(SaveAnswered(form))
         Assert.False(form.Visible)
         Dim saved = IO.Directory.GetFiles(folder).Single()
         Assert.Equal("shot.jpg", IO.Path.GetFileName(saved))
@@ -135,6 +129,14 @@ Public Class DesctopTests
         Dim form = Capture()
         Drag(form, 100, 100, 300, 250)
         form.txtFileName.Text = "/nonexistent/shot"
+        Assert.NotNull(SaveAnswered(form))
+        Assert.False(form.Visible)
+        form.Close()
+    End Sub
+
+    ''' <summary>Clicks the panel's Save, accepts the Save dialog and closes a message box that follows it;
+    ''' returns that message box, or Nothing when none showed.</summary>
+    Private Function SaveAnswered(ByVal form As frmDesctop) As Form
         Dim shown As Form = Nothing
         Dim answer As New Timer With {.Interval = 500}
         AddHandler answer.Tick, Sub()
@@ -152,10 +154,8 @@ Public Class DesctopTests
         Finally
             answer.Stop()
         End Try
-        Assert.NotNull(shown)
-        Assert.False(form.Visible)
-        form.Close()
-    End Sub
+        Return shown
+    End Function
 
     <Fact>
     Public Sub CloseAndEscapeHideTheForm()

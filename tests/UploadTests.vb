@@ -5,6 +5,7 @@ Public Class UploadTests
 
     Private ReadOnly host As PictureHost
     Private ReadOnly screens As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "screens")
+    Private ReadOnly localUpdater As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "scnupdate.exe")
 
     Public Sub New(ByVal host As PictureHost)
         Me.host = host
@@ -106,50 +107,40 @@ Public Class UploadTests
 
     <Fact>
     Public Sub UpdateStartsNewerVersionOnly()
-        Dim local = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "scnupdate.exe")
-        IO.Directory.CreateDirectory(IO.Path.Combine(host.Data, "update"))
-        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TorriLor.exe"), IO.Path.Combine(host.Data, "update", "scnupdate.exe"), True)
-        IO.File.Delete(local)
+        IO.File.Delete(localUpdater)
 
         Dim form As frmDesctop
         ' The same version, also as a file that ends in a line break.
         For Each version In {"1.0.0.0", "1.0.0.0" & vbLf}
-            IO.File.WriteAllText(IO.Path.Combine(host.Data, "update", "version.php"), version)
+            HostUpdate(version)
             form = StartDesctop()
             form.Timer3.Enabled = True
             Pump(Function() Not form.Timer3.Enabled)
-            Pump(Function() IO.File.Exists(local), 2)
-            Assert.False(IO.File.Exists(local))
+            Pump(Function() IO.File.Exists(localUpdater), 2)
+            Assert.False(IO.File.Exists(localUpdater))
             form.Close()
         Next
 
-        IO.File.WriteAllText(IO.Path.Combine(host.Data, "update", "version.php"), "1.0.1.0")
+        HostUpdate("1.0.1.0")
         form = StartDesctop()
         form.Timer3.Enabled = True
-        Dim started As Process = Nothing
-        Pump(Function()
-                 started = Process.GetProcesses().FirstOrDefault(Function(p) CommandLine(p).Contains("scnupdate.exe"))
-                 Return started IsNot Nothing
-             End Function, 20)
+        Dim started = StartedUpdater(20)
         Assert.NotNull(started)
         started.Kill()
-        Assert.Equal(IO.File.ReadAllBytes(IO.Path.Combine(host.Data, "update", "scnupdate.exe")), IO.File.ReadAllBytes(local))
+        Assert.Equal(IO.File.ReadAllBytes(IO.Path.Combine(host.Data, "update", "scnupdate.exe")), IO.File.ReadAllBytes(localUpdater))
         form.Close()
     End Sub
 
     <Fact>
     Public Sub UpdateGoesOnWhenOldUpdaterCannotBeDeleted()
-        Dim local = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "scnupdate.exe")
-        IO.Directory.CreateDirectory(IO.Path.Combine(host.Data, "update"))
-        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TorriLor.exe"), IO.Path.Combine(host.Data, "update", "scnupdate.exe"), True)
-        IO.File.WriteAllText(IO.Path.Combine(host.Data, "update", "version.php"), "1.0.1.0")
-        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TorriLor.exe"), local, True)
-        Process.Start("chattr", "+i " & local).WaitForExit()
+        HostUpdate("1.0.1.0")
+        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TorriLor.exe"), localUpdater, True)
+        Process.Start("chattr", "+i " & localUpdater).WaitForExit()
         Dim released = False
         Dim release As New Threading.Thread(Sub()
                                                 Threading.Thread.Sleep(5000)
                                                 released = True
-                                                Process.Start("chattr", "-i " & local).WaitForExit()
+                                                Process.Start("chattr", "-i " & localUpdater).WaitForExit()
                                             End Sub)
         release.Start()
         Dim form = StartDesctop()
@@ -157,18 +148,31 @@ Public Class UploadTests
         Pump(Function() Not form.Timer3.Enabled)
         Dim spun = released
         ' The download into the old file fails: neither file may be started.
-        Dim started As Process = Nothing
-        Pump(Function()
-                 started = Process.GetProcesses().FirstOrDefault(Function(p) CommandLine(p).Contains("scnupdate.exe"))
-                 Return started IsNot Nothing
-             End Function, 3)
+        Dim started = StartedUpdater(3)
         If started IsNot Nothing Then started.Kill()
         release.Join()
-        IO.File.Delete(local)
+        IO.File.Delete(localUpdater)
         form.Close()
         Assert.False(spun)
         Assert.Null(started)
     End Sub
+
+    ''' <summary>Deploys this build's program as the host's updater, with the given version.php.</summary>
+    Private Sub HostUpdate(ByVal version As String)
+        IO.Directory.CreateDirectory(IO.Path.Combine(host.Data, "update"))
+        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TorriLor.exe"), IO.Path.Combine(host.Data, "update", "scnupdate.exe"), True)
+        IO.File.WriteAllText(IO.Path.Combine(host.Data, "update", "version.php"), version)
+    End Sub
+
+    ''' <summary>The updater's process once one runs, or Nothing after the given seconds.</summary>
+    Private Shared Function StartedUpdater(ByVal seconds As Integer) As Process
+        Dim started As Process = Nothing
+        Pump(Function()
+                 started = Process.GetProcesses().FirstOrDefault(Function(p) CommandLine(p).Contains("scnupdate.exe"))
+                 Return started IsNot Nothing
+             End Function, seconds)
+        Return started
+    End Function
 
     Private Shared Function CommandLine(ByVal p As Process) As String
         Try
