@@ -111,12 +111,9 @@ Public Class frmDesctop
     End Sub
 
     Private Function InvertImage(ByVal image As Bitmap, ByVal InvertAlpha As Boolean) As Bitmap
-        Dim dummy As New PictureBox
-        dummy.Image = image
-        image = CType(dummy.Image.Clone(), Bitmap)
+        image = CType(image.Clone(), Bitmap)
 
         With image
-            Dim iX As Integer = 0
             Dim L As Integer
             Dim bmpData As BitmapData = _
               .LockBits(New Rectangle(0, 0, .Width, .Height), _
