@@ -198,7 +198,7 @@ Public Class frmDesctop
                             cropHeight = CInt(e.Y - CropY)
                         Else
                             cropHeight = oCropY - e.Y
-                            CropY = CInt(e.Y)
+                            CropY = e.Y
                         End If
 
                         If e.X > oCropX Then
@@ -206,7 +206,7 @@ Public Class frmDesctop
                             cropWidth = CInt(e.X - CropX)
                         Else
                             cropWidth = oCropX - e.X
-                            CropX = CInt(e.X)
+                            CropX = e.X
                         End If
 
                         PictureBox1.Refresh()
