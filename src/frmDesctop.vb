@@ -479,16 +479,15 @@ Err_file:
 
     Private Function RandFileName() As String
         Dim strNewFilename As String = ""
-        Dim vHVP As Integer = 0
         Dim vRnd As Integer = 0
         Dim vPos As Integer = 1
         Dim rng As New System.Security.Cryptography.RNGCryptoServiceProvider()
         Dim randomBytes(19) As Byte
         rng.GetBytes(randomBytes)
-        For vHVP = 1 To 20
-            vRnd = randomBytes(vHVP - 1) Mod 26 + 1
+        For vPos = 1 To 20
+            vRnd = randomBytes(vPos - 1) Mod 26 + 1
             strNewFilename = strNewFilename & Convert.ToChar(96 + vRnd)
-        Next vHVP
+        Next vPos
         RandFileName = strNewFilename
     End Function
 
